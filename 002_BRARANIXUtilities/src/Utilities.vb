@@ -491,6 +491,13 @@ Public Class ByteBuffer
 
     End Sub
 
+    ' Append an Integer constant such as &H2 as one Byte
+    Public Sub Append(ByVal Value As Integer)
+
+        Me.AppendAsByte(Value)
+
+    End Sub
+
     ' Append a Character to the Buffer
     Public Sub Append(ByVal Value As Char)
 
@@ -842,14 +849,15 @@ Public Class PathSplitter
         End Get
     End Property
 
-    ReadOnly Property Path(ByVal WithSlash As Boolean) As String
+    ReadOnly Property Path(Optional ByVal WithSlash As Boolean = False) As String
         Get
             Dim SlashOffset As Integer = 1
             If WithSlash Then SlashOffset = 0
             Dim TempString As String
             ' "C:\dir\f.txt" gives "C:\dir", or "C:\dir\" with the slash. Without any backslash,
             ' WithSlash = False asks Mid for length -1, which throws.
-            TempString = Mid(m_FullPath, 1, InStrRev(m_FullPath, "\", -1, CompareMethod.Text) - SlashOffset)
+            ' A forward slash, as in the paths Mono gives, also counts as a separator here.
+            TempString = Mid(m_FullPath, 1, Math.Max(InStrRev(m_FullPath, "\"), InStrRev(m_FullPath, "/")) - SlashOffset)
             Return TempString
         End Get
     End Property

@@ -24,6 +24,10 @@ Public Class VarMap
         SubMapsOnly
         LabelsOnly
         SubMapsAndLabels
+        ''' <summary>
+        ''' The top-level entries of a message file, which are its sub-maps.
+        ''' </summary>
+        [Default] = SubMapsOnly
     End Enum
 #End Region
 #Region " Constructor "
@@ -538,7 +542,7 @@ Public Class VarMap
     ''' <summary>
     ''' Return Comma Delimited List of Labels
     ''' </summary>
-    Public Function GetLabelListAsArray(ByVal Path As String, ByVal Mode As GetMode) As String()
+    Public Function GetLabelListAsArray(Optional ByVal Path As String = "", Optional ByVal Mode As GetMode = GetMode.Default) As String()
         Dim StringList As String
         StringList = GetLabelList(Path, ",", Mode)
         If StringList.Length = 0 Then
