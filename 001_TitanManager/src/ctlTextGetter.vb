@@ -289,16 +289,22 @@ Public Class ctlTextGetter
         ' The walk moves the selection one character at a time. It runs on a copy so the user's
         ' caret and selection in rtbInput are left alone.
         DComp.Rtf = rtbInput.Rtf
-        For I = 0 To DComp.TextLength - 1
+        ' Mono's copy ends in an extra newline and hands colours back as plain ARGB values, so the
+        ' walk covers rtbInput's own length and each colour is matched to a sign colour by value.
+        For I = 0 To rtbInput.TextLength - 1
             DComp.SelectionStart = I
             DComp.SelectionLength = 1
-            If DComp.SelectionColor <> LastColor Then
+            Dim SelColor As Color = DComp.SelectionColor
+            For Each SignColor As Color In {m_RedSolidColor, m_GreenSolidColor, m_YellowSolidColor, m_RedFlashColor, m_GreenFlashColor, m_YellowFlashColor}
+                If SignColor.ToArgb() = SelColor.ToArgb() Then SelColor = SignColor
+            Next
+            If SelColor <> LastColor Then
                 If LastColor = m_RedFlashColor OrElse LastColor = m_GreenFlashColor OrElse LastColor = m_YellowFlashColor Then
                     LastFlash = True
                 Else
                     LastFlash = False
                 End If
-                If DComp.SelectionColor = m_RedFlashColor OrElse DComp.SelectionColor = m_GreenFlashColor OrElse DComp.SelectionColor = m_YellowFlashColor Then
+                If SelColor = m_RedFlashColor OrElse SelColor = m_GreenFlashColor OrElse SelColor = m_YellowFlashColor Then
                     FlashState = True
                 Else
                     FlashState = False
@@ -316,20 +322,20 @@ Public Class ctlTextGetter
                 ' The hue code is skipped when only the flash state changed on the same hue,
                 ' because the ~f code already covers it. For example, "AB" in DarkRed then "C" in
                 ' OrangeRed gives "~c0AB~f1C".
-                If DComp.SelectionColor = m_RedSolidColor AndAlso Not LastColor = m_RedFlashColor Then
+                If SelColor = m_RedSolidColor AndAlso Not LastColor = m_RedFlashColor Then
                     CurChar += "~c0"
-                ElseIf DComp.SelectionColor = m_GreenSolidColor AndAlso Not LastColor = m_GreenFlashColor Then
+                ElseIf SelColor = m_GreenSolidColor AndAlso Not LastColor = m_GreenFlashColor Then
                     CurChar += "~c1"
-                ElseIf DComp.SelectionColor = m_YellowSolidColor AndAlso Not LastColor = m_YellowFlashColor Then
+                ElseIf SelColor = m_YellowSolidColor AndAlso Not LastColor = m_YellowFlashColor Then
                     CurChar += "~c2"
-                ElseIf DComp.SelectionColor = m_RedFlashColor AndAlso Not LastColor = m_RedSolidColor Then
+                ElseIf SelColor = m_RedFlashColor AndAlso Not LastColor = m_RedSolidColor Then
                     CurChar += "~c0"
-                ElseIf DComp.SelectionColor = m_GreenFlashColor AndAlso Not LastColor = m_GreenSolidColor Then
+                ElseIf SelColor = m_GreenFlashColor AndAlso Not LastColor = m_GreenSolidColor Then
                     CurChar += "~c1"
-                ElseIf DComp.SelectionColor = m_YellowFlashColor AndAlso Not LastColor = m_YellowSolidColor Then
+                ElseIf SelColor = m_YellowFlashColor AndAlso Not LastColor = m_YellowSolidColor Then
                     CurChar += "~c2"
                 End If
-                LastColor = DComp.SelectionColor
+                LastColor = SelColor
             End If
             CurChar += DComp.SelectedText
         Next
