@@ -81,7 +81,7 @@ Public Class Sign
             Case "04" : Result = m_State.Get("Inventory", "")
             Case "9B", "9A", "65"
                 Dim Slot As Integer = m_BBF.Hex2Int32(Left(Data, 2))
-                If Slot < 1 OrElse Slot > m_BBF.Hex2Int32(Right(m_State.Get("Inventory", "00"), 2)) Then
+                If Slot < 1 OrElse Slot > Slots() Then
                     Status = "01"
                 ElseIf Cmd = "9B" Then
                     Dim P As String = "Msg." & Slot & "."
@@ -110,6 +110,8 @@ Public Class Sign
                     Status = "02"
                 ElseIf (Asc(Cmd(1)) And 1) = 0 Then
                     Result = m_Live.Get(Setting, "")
+                ElseIf Setting = "StartupMsg" AndAlso m_BBF.Hex2Int32(Data) > Slots() Then
+                    Status = "01"
                 ElseIf Data.Length = m_Live.Get(Setting, "").Length Then
                     m_Live.Set(Setting, Data)
                 Else
@@ -119,6 +121,10 @@ Public Class Sign
 
         Dim Text As String = "F9" & OwnAddress() & Cmd & Param & Status & Result
         Return Text & Checksum(Text)
+    End Function
+
+    Private Shared Function Slots() As Integer
+        Return m_BBF.Hex2Int32(Right(m_State.Get("Inventory", "00"), 2))
     End Function
 
     ''' <summary>
