@@ -38,6 +38,8 @@ Public Class ctlTextGetter
         System.Runtime.InteropServices.Marshal.Copy(fontData, 0, fontPtr, fontData.Length)
 
         ThisFont.AddMemoryFont(fontPtr, fontData.Length)
+        ' The collection must outlive the fonts made from it, so the control keeps it.
+        m_FntFC = ThisFont
 
         Dim dummy As Integer = 1
         ' Registers the font with GDI as well as GDI+, since RichTextBox draws through GDI and

@@ -66,6 +66,7 @@ Public Class ModalAnswerer
     Public Answer As DialogResult = DialogResult.OK
     Public OnDialog As Action(Of Form)
     Private WithEvents m_Timer As New Timer With {.Interval = 50}
+    Private ReadOnly m_Started As Date = Now
 
     Sub New(Optional ByVal Answer As DialogResult = DialogResult.OK, Optional ByVal OnDialog As Action(Of Form) = Nothing)
         Me.Answer = Answer
@@ -80,6 +81,10 @@ Public Class ModalAnswerer
             If TextField IsNot Nothing Then
                 Texts.Add(CStr(TextField.GetValue(F)))
                 F.DialogResult = Answer
+            ElseIf Now > m_Started.AddSeconds(20) Then
+                ' A dialog the test could not finish is cancelled, so that the test fails instead of hanging.
+                Texts.Add("Dialog left open: " & F.Text)
+                F.DialogResult = DialogResult.Cancel
             ElseIf OnDialog IsNot Nothing Then
                 OnDialog(F)
             End If
