@@ -441,7 +441,7 @@ Public Class ByteBuffer
             Extend()
         End While
 
-        Array.Copy(m_Buffer, 0, m_Buffer, 1, m_Used)
+        Array.Copy(m_Buffer, Index, m_Buffer, Index + 1, m_Used - Index)
         m_Used = m_Used + 1
         m_Buffer(Index) = Value
 
@@ -456,7 +456,7 @@ Public Class ByteBuffer
             Extend()
         End While
 
-        Array.Copy(m_Buffer, 0, m_Buffer, 2, m_Used)
+        Array.Copy(m_Buffer, Index, m_Buffer, Index + 2, m_Used - Index)
         m_Used = m_Used + 2
         If (Endian = EndianStyle.BigEndian) Then
             ' Handle Big-Endian Orders

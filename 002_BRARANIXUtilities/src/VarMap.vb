@@ -594,12 +594,12 @@ Public Class VarMap
         For Each MO In Map.BaseArrayList()
             If TypeOf MO Is VarMap Then
                 If Mode = GetMode.SubMapsOnly Or Mode = GetMode.SubMapsAndLabels Then
-                    If SB.Length > 0 Then SB += ","
+                    If SB.Length > 0 Then SB += Delimiter
                     SB += CType(MO, VarMap).Label
                 End If
             ElseIf TypeOf MO Is MapValueObject Then
                 If Mode = GetMode.LabelsOnly Or Mode = GetMode.SubMapsAndLabels Then
-                    If SB.Length > 0 Then SB += ","
+                    If SB.Length > 0 Then SB += Delimiter
                     SB += CType(MO, MapValueObject).Label
                 End If
             End If
