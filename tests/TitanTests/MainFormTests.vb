@@ -334,6 +334,10 @@ Public Class MainFormTests
         Pump()
         Assert.Contains("Tx: F90199000380000A0211~c0HELLO~n01~c1WORLD", Trace.TraceOutput.Text)
         Assert.Contains("Rx: F9019900", Trace.TraceOutput.Text)
+        Trace.Close()
+        Assert.False(Trace.Visible)
+        Handle(m_Form, "ShowTraceToolStripMenuItem_Click")
+        Assert.True(Trace.Visible)
     End Sub
 
     <Fact>
