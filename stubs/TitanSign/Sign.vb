@@ -71,7 +71,6 @@ Public Class Sign
         Dim Data As String = Mid(Req, 11)
         Dim Status As String = "00"
         Dim Result As String = ""
-        Dim Setting As String = SettingName(Cmd, Param)
 
         Select Case Cmd
             Case "31" : Result = m_State.Get("Interface", "")
@@ -106,6 +105,7 @@ Public Class Sign
             Case "48"
                 m_Live = m_State.GetSubMapAsNewVarMap("Settings")
             Case Else
+                Dim Setting As String = SettingName(Cmd, Param)
                 If Setting Is Nothing Then
                     Status = "02"
                 ElseIf (Asc(Cmd(1)) And 1) = 0 Then

@@ -34,8 +34,8 @@ Public Class MainFormTests
         End Using
     End Sub
 
-    Private Function Row(ByVal Index As Integer) As String
-        Return String.Join("|", m_Form.lstMsgs.Items(Index).SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(S) S.Text))
+    Private Function Row(ByVal Index As Integer, Optional ByVal F As frmMain = Nothing) As String
+        Return String.Join("|", If(F, m_Form).lstMsgs.Items(Index).SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(S) S.Text))
     End Function
 
     <Fact>
@@ -271,17 +271,19 @@ Public Class MainFormTests
         Assert.Equal("80", Saved.Get("1.Format", ""))
         Assert.Equal("11~c0HELLO~n01~c1WORLD", Saved.Get("1.EncodedText", ""))
 
-        Using F2 As frmMain = OpenMainForm(Nothing)
+        Dim F2 As frmMain = OpenMainForm(Nothing)
+        Try
             Using Boxes As New ModalAnswerer(OnDialog:=ModalAnswerer.ChooseFile(FileName))
                 Handle(F2, "btnLoad_Click")
             End Using
             Assert.Equal(8, F2.lstMsgs.Items.Count)
-            Assert.Equal("1|1|10|2|HELLO, WORLD", String.Join("|", F2.lstMsgs.Items(0).SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(S) S.Text)))
+            Assert.Equal("1|1|10|2|HELLO, WORLD", Row(0, F2))
             Assert.True(F2.lstMsgs.Items.Cast(Of ListViewItem).All(Function(I) I.ForeColor = Color.Red))
             Assert.True(F2.btnWriteMessages.Enabled)
             Assert.True(F2.btnWriteAll.Enabled)
-            CType(GetField(F2, "m_Tracer"), Form).Dispose()
-        End Using
+        Finally
+            CloseMainForm(F2)
+        End Try
     End Sub
 
     <Fact>
