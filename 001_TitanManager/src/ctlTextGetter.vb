@@ -97,6 +97,16 @@ Public Class ctlTextGetter
         End If
     End Sub
 
+    ' A line holds no line break. Mono's Copy ends its rich text in a paragraph mark, so a paste
+    ' (menu or Ctrl+V) brings one along; it is taken out here, keeping the pasted colours.
+    Private Sub rtbInput_TextChanged(sender As Object, e As EventArgs) Handles rtbInput.TextChanged
+        Dim I As Integer = rtbInput.Text.IndexOfAny({ControlChars.Cr, ControlChars.Lf})
+        If I >= 0 Then
+            rtbInput.Select(I, 1)
+            rtbInput.SelectedText = ""
+        End If
+    End Sub
+
     'Load from Titan protocol text
     Public Sub FromEncodedText(ET As String)
         m_Justification = "1"

@@ -79,4 +79,16 @@ Public Class EditDialogTests
         Assert.Equal("11~c0KEEP", M.EncodedText)
         Assert.Equal(3, M.MessageTimer)
     End Sub
+    <Fact>
+    Public Sub CopyAndPasteBetweenLinesBringsNoLineBreak()
+        Dim M As New TextMessage With {.Format = &H80, .EncodedText = "11~c0HELLO~n01~c1WORLD"}
+        Edit(M, Sub(D)
+                    D.TextGetter1.rtbInput.Select(0, 5)
+                    D.TextGetter1.cmuCopy.PerformClick()
+                    D.TextGetter3.rtbInput.Select(0, 0)
+                    D.TextGetter3.cmuPaste.PerformClick()
+                    D.btnOK.PerformClick()
+                End Sub)
+        Assert.Equal("11~c0HELLO~n01~c1WORLD~n11~c0HELLO", M.EncodedText)
+    End Sub
 End Class
