@@ -171,13 +171,15 @@ Public Class MessageStore
     End Sub
 
     Public Function ToFile(ByVal FileSpec As String) As Boolean
-        Call ToMap.ToFile(FileSpec)
+        Dim MsgMap As BRARANIX.Utilities.VarMap = ToMap()
+        Call MsgMap.ToFile(FileSpec)
+        Return Not MsgMap.InError()
     End Function
 
     Public Function FromFile(ByVal FileSpec As String) As Boolean
         m_IsUpdating = True
         Dim MsgMap As BRARANIX.Utilities.VarMap = New BRARANIX.Utilities.VarMap
-        Call MsgMap.FromFile(FileSpec)
+        FromFile = MsgMap.FromFile(FileSpec)
         Call FromMap(MsgMap)
         m_IsUpdating = False
     End Function

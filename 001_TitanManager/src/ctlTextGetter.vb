@@ -50,8 +50,9 @@ Public Class ctlTextGetter
             0, _
             dummy)
 
-        System.Runtime.InteropServices. _
-            Marshal.FreeHGlobal(fontPtr)
+        ' GDI+ reads the font from this memory for as long as the collection lives, so it is
+        ' freed only when the control goes.
+        AddHandler Disposed, Sub() System.Runtime.InteropServices.Marshal.FreeHGlobal(fontPtr)
 
         ' Uses the first family found in the embedded file.
         Return New Font(ThisFont.Families(0), Size)
@@ -86,7 +87,7 @@ Public Class ctlTextGetter
         Init()
         rtbInput.Font = LoadFont(20.25)
         rtbInput.SelectAll()
-        rtbInput.SelectionColor = Color.Red
+        rtbInput.SelectionColor = m_RedSolidColor
         rtbInput.SelectionLength = 0
     End Sub
 
@@ -98,9 +99,10 @@ Public Class ctlTextGetter
     End Sub
 
     ' A line holds no line break. Mono's Copy ends its rich text in a paragraph mark, so a paste
-    ' (menu or Ctrl+V) brings one along; it is taken out here, keeping the pasted colours.
+    ' (menu or Ctrl+V) brings one along; it is taken out here, keeping the pasted colours. A tilde
+    ' is taken out too: the sign reads every "~" as the start of a code, so it cannot be text.
     Private Sub rtbInput_TextChanged(sender As Object, e As EventArgs) Handles rtbInput.TextChanged
-        Dim I As Integer = rtbInput.Text.IndexOfAny({ControlChars.Cr, ControlChars.Lf})
+        Dim I As Integer = rtbInput.Text.IndexOfAny({ControlChars.Cr, ControlChars.Lf, "~"c})
         If I >= 0 Then
             rtbInput.Select(I, 1)
             rtbInput.SelectedText = ""
@@ -351,6 +353,7 @@ Public Class ctlTextGetter
             End If
             CurChar += DComp.SelectedText
         Next
+        DComp.Dispose()
         Return CurChar
     End Function
 

@@ -729,6 +729,8 @@ Public Class frmMain
         Dim M As TextMessage
         Dim listItem As ListViewItem
 
+        ' A running read or write loop still works on the list and the store.
+        If m_Running Then Exit Sub
         Path = New BRARANIX.Utilities.PathSplitter
         Path.FullPath = Application.ExecutablePath
         OFD = New System.Windows.Forms.OpenFileDialog
@@ -1187,6 +1189,7 @@ Public Class frmMain
 
             If (rtbTestLineClear.Checked) Then
                 If Not WriteDisplayClear() Then
+                    MsgBox("Clear Display Failed")
                 End If
             Else
                 If (rtbTestLine1.Checked) Then
@@ -1198,7 +1201,7 @@ Public Class frmMain
                 ElseIf (rtbTestLine4.Checked) Then
                     TestMode = &H83
                 End If
-                WriteDisplayTestMode(TestMode)
+                If Not WriteDisplayTestMode(TestMode) Then MsgBox("Line Test Failed")
             End If
 
             m_TitanViaSerial.Close()
@@ -1267,8 +1270,8 @@ Public Class frmMain
         Dim Response As ByteBuffer
 
         Try
+            ' A running read, write or clear keeps its guard; the message is simply not shown.
             If m_Running Then
-                m_Running = False
                 Exit Sub
             End If
 

@@ -6,8 +6,10 @@ Imports System.IO
 
 Public Class StringCryptor
     Private m_Utf8Encoder As New Utf8Encoding
-    Private m_Key() As Byte = New Byte(23) {1, 2, 3, 4, 5, 6, 7, 8, 9, 10, 11, 12, 13, 14, 15, 16, 17, 18, 19, 20, 21, 22, 23, 24}
-    Private m_IV() As Byte = New Byte(7) {1, 2, 3, 4, 5, 6, 7, 8}
+    ' Until Key and InitialisationVector are set, each instance uses a random key and vector of
+    ' its own.
+    Private m_Key() As Byte = TripleDES.Create().Key
+    Private m_IV() As Byte = TripleDES.Create().IV
 
     Public WriteOnly Property Key As String
         Set(Value As String)
@@ -16,6 +18,8 @@ Public Class StringCryptor
             newKey = newKey.Substring(0, 24)
 
             m_Key = m_Utf8Encoder.GetBytes(newKey)
+            ' A character outside ASCII takes more than one byte, so the key is cut back to 24 bytes.
+            ReDim Preserve m_Key(23)
         End Set
     End Property
 
@@ -26,6 +30,7 @@ Public Class StringCryptor
             newIV = newIV.Substring(0, 8)
 
             m_IV = m_Utf8Encoder.GetBytes(newIV)
+            ReDim Preserve m_IV(7)
         End Set
     End Property
 

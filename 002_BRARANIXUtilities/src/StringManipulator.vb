@@ -18,6 +18,8 @@ Public Class StringManipulator
 
     Public Function GetExtension(Full As String) As String
         For i As Integer = Full.Length - 1 To 0 Step -1
+            ' A dot before the last folder separator belongs to a folder, not to the file name.
+            If Full.Substring(i, 1) = "\" OrElse Full.Substring(i, 1) = "/" Then Exit For
             Dim found As Integer = Full.IndexOf(".", i)
             If found > -1 Then Return Full.Substring(found)
         Next
@@ -118,8 +120,9 @@ Public Class StringManipulator
 
     Public Function CountTotal([String] As String, Chars As String) As Integer
         Dim count As Integer
-        For i As Integer = 0 To [String].Length - 1 Step Chars.Length
-            If i + Chars.Length <= [String].Length AndAlso String.Compare([String].Substring(i, Chars.Length), Chars, True) = 0 Then count += 1
+        ' Every position is tried; a match moves on past itself, so matches do not overlap.
+        For i As Integer = 0 To [String].Length - 1
+            If i + Chars.Length <= [String].Length AndAlso String.Compare([String].Substring(i, Chars.Length), Chars, True) = 0 Then count += 1 : i += Chars.Length - 1
         Next
         Return count
     End Function
@@ -188,6 +191,8 @@ Public Class StringManipulator
     Public Function Initials([String] As String, Capitalize As Boolean, ReturnSeparator As Boolean, Optional Separator As String = " ") As String
         Dim Chars() As String = [String].Split(Separator)
         For i As Integer = 0 To Chars.Length - 1
+            ' Two separators in a row leave an empty word, which has no initial.
+            If Chars(i).Length = 0 Then Continue For
             If Capitalize Then
                 Chars(i) = Chars(i).Substring(0, 1).ToUpper & "."
             Else
@@ -200,10 +205,10 @@ Public Class StringManipulator
 
     Public Function Title([String] As String, Optional Separator As String = " ") As String
         Dim result As String = ""
-        If [String].IndexOf(Separator) > -1 Then
+        If [String].Length > 0 Then
             Dim Chars() As String = [String].Split(Separator)
             For i As Integer = 0 To Chars.Length - 1
-                If Chars(i).Length = 1 Then
+                If Chars(i).Length <= 1 Then
                     Chars(i) = Chars(i).ToUpper
                 Else
                     Chars(i) = Chars(i).Substring(0, 1).ToUpper & Chars(i).Substring(1)
@@ -218,7 +223,7 @@ Public Class StringManipulator
         If [String].IndexOf(Separator) > -1 Then
             Dim Chars() As String = [String].Split(Separator)
             For i As Integer = 0 To Chars.Length - 1
-                If AscW(Chars(i).Substring(0, 1)) <> AscW(Chars(i).Substring(0, 1).ToUpper) Then Return False
+                If Chars(i).Length > 0 AndAlso AscW(Chars(i).Substring(0, 1)) <> AscW(Chars(i).Substring(0, 1).ToUpper) Then Return False
             Next
         End If
         Return True
@@ -255,19 +260,19 @@ Public Class StringManipulator
         strength = [String].Length * 3
         Dim hasUpper As Boolean
         Dim hasLower As Boolean
-        For i As Integer = 1 To [String].Length - 1
-            If AscW([String].Substring(i, 1)) >= 65 AndAlso AscW([String].Substring(i, 1)) <= 92 Then
+        For i As Integer = 0 To [String].Length - 1
+            If AscW([String].Substring(i, 1)) >= 65 AndAlso AscW([String].Substring(i, 1)) <= 90 Then
                 hasUpper = True
             End If
         Next
-        For i As Integer = 1 To [String].Length - 1
+        For i As Integer = 0 To [String].Length - 1
             If AscW([String].Substring(i, 1)) >= 97 And AscW([String].Substring(i, 1)) <= 122 Then
                 hasLower = True
             End If
         Next
 
         If hasUpper And hasLower Then strength *= 1.2
-        For i As Integer = 1 To [String].Length - 1
+        For i As Integer = 0 To [String].Length - 1
             If AscW([String].Substring(i, 1)) >= 48 And AscW([String].Substring(i, 1)) <= 57 Then
                 If Not (hasUpper Or hasLower) Then
                     Exit For
@@ -278,7 +283,7 @@ Public Class StringManipulator
             End If
         Next
 
-        For i As Integer = 1 To [String].Length - 1
+        For i As Integer = 0 To [String].Length - 1
             If AscW([String].Substring(i, 1)) <= 47 Or
                     AscW([String].Substring(i, 1)) >= 123 Or
                         (AscW([String].Substring(i, 1)) >= 58 And AscW([String].Substring(i, 1)) <= 64) Then
@@ -303,7 +308,7 @@ Public Class StringManipulator
         For i As Integer = 0 To [String].Length - 1
             ts.Append([String].Substring(i, 1) & Separator)
         Next
-        Return ts.ToString.Substring(0, ts.Length - 1)
+        Return ts.ToString.Substring(0, Math.Max(0, ts.Length - Separator.Length))
     End Function
     Public Function InsertSeparatorEvery([String] As String, Separator As String, Count As Integer) As String
         Dim ts As New StringBuilder
@@ -314,7 +319,7 @@ Public Class StringManipulator
                 ts.Append([String].Substring(i) & Separator)
             End If
         Next
-        Return ts.ToString.Substring(0, ts.Length - 1)
+        Return ts.ToString.Substring(0, Math.Max(0, ts.Length - Separator.Length))
     End Function
     Public Function InsertSeparatorAt([String] As String, Separator As String, Position As Integer) As String
         Return [String].Substring(0, Position) & Separator & [String].Substring(Position)
@@ -353,10 +358,14 @@ Public Class StringManipulator
             'If starts with ", i keep adding elements until i find another that ends with " (this word is ""some thing"")
             If words(i).StartsWith("""") Then
                 OneSplit = New ArrayList
+                ' The opening quote is dropped first, so a one-word quote such as "a" gives a.
+                words(i) = words(i).Substring(1)
                 For k As Integer = i To words.Length - 1
+                    ' Every word taken into the quote is passed over by the outer loop, also when
+                    ' the quote never closes.
+                    i = k
                     If words(k).EndsWith("""") Then
                         OneSplit.Add(words(k).Substring(0, words(k).Length - 1))
-                        i = k
                         Exit For
                     ElseIf words(k).StartsWith("""") Then
                         words(k) = words(k).Substring(1)

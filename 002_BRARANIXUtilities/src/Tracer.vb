@@ -86,6 +86,11 @@ Public Class Tracer
     '' <remarks>This method should be called whenever a new TraceOptions object is assigned to the m_TraceOptions variable.</remarks>
     Private Sub RefreshDisplay()
         Try
+            ' The checkboxes of an earlier call go first, so that a second call (the setter, then
+            ' Load) does not lay a new set over them.
+            For I As Integer = pnlOptions.Controls.Count - 1 To 0 Step -1
+                If TypeOf pnlOptions.Controls(I).Tag Is FieldDetail Then pnlOptions.Controls(I).Dispose()
+            Next
             If m_TraceSpec IsNot Nothing Then
                 Dim AnyActive As Boolean = False
                 gbxOptions.Visible = True
@@ -131,6 +136,8 @@ Public Class Tracer
                         F.OwningCheckbox = CB
                         AddHandler CB.CheckedChanged, AddressOf CheckBoxChanged
                     Next
+                    G.Dispose()
+                    SF.Dispose()
 
                     gbxOptions.Top = MainMenu.Height + 4
                     ' Example: a widest checkbox of 150 gives a group box 175 wide. With a form
@@ -149,6 +156,8 @@ Public Class Tracer
                     If AnyActive Then Active = True
                     Return
                 End If
+                G.Dispose()
+                SF.Dispose()
             Else
                 ' With no options object, the pane takes the full width and a forced message says
                 ' so. An options object with no public fields takes neither branch and leaves the
@@ -570,6 +579,7 @@ Public Class Tracer
                 Dim NewTrace As TraceData
                 If m_TraceQueue.TryDequeue(NewTrace) Then
                     If (TraceOutput IsNot Nothing) AndAlso (Not TraceOutput.IsDisposed) Then
+                        TruncateTrace(NewTrace.TraceText.Length)
                         TraceOutput.AppendText(NewTrace.TraceText)
                         TraceOutput.ScrollToCaret()
                     End If
@@ -665,7 +675,7 @@ Public Class Tracer
             If Me.InvokeRequired Then System.Threading.Thread.Sleep(100)
         Else
             MyBase.Show()
-            m_Active = True
+            BringMeToFront()
         End If
     End Sub
 

@@ -840,7 +840,8 @@ Public Class PathSplitter
             Dim DotOffset As Integer = 1
             If WithDot Then DotOffset = 0
             Dim DotPos As Integer
-            DotPos = InStr(m_FullPath, ".")
+            ' Only a dot in the file name counts; one in a folder name gives no extension.
+            DotPos = InStr(Mid(m_FullPath, Math.Max(InStrRev(m_FullPath, "\"), InStrRev(m_FullPath, "/")) + 1), ".")
             If DotPos > 0 Then
                 Return Mid(m_FullPath, InStrRev(m_FullPath, ".", -1, CompareMethod.Text) + DotOffset)
             Else

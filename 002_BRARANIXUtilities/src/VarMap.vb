@@ -253,7 +253,9 @@ Public Class VarMap
             For Each MO In m_MapData
                 If TypeOf MO Is VarMap Then
                     If CType(MO, VarMap).Label = NewMap Then
-                        CType(MO, VarMap).Label = NewPath
+                        ' The rest of the path is renamed inside the sub-map, so NewPath is the
+                        ' new name of the last label alone.
+                        CType(MO, VarMap).Rename(MinorPath, NewPath)
                         m_LastItemIndex = m_MapData.IndexOf(MO)
                         Exit For
                     End If
@@ -262,6 +264,7 @@ Public Class VarMap
         Else
             ' Only the first value label with this name is renamed; a map of the same name is not
             ' matched in this branch.
+            If IsLabel(NewPath) Then Exit Sub
             For Each MO In m_MapData
                 If TypeOf MO Is MapValueObject Then
                     If CType(MO, MapValueObject).Label = Path Then
@@ -806,7 +809,8 @@ Public Class VarMap
         Dim SB As String
 
         Try
-            MySReader = New IO.StreamReader(FileSpec, New System.Text.UTF7Encoding)
+            ' StringToFile writes UTF-8, so the file is read back as UTF-8.
+            MySReader = New IO.StreamReader(FileSpec, System.Text.Encoding.UTF8)
             SB = MySReader.ReadToEnd
             MySReader.Close()
             Return SB
@@ -904,7 +908,8 @@ Public Class VarMap
             End If
         Next
         Indent -= 1
-        MapData += RepeatString("" + vbTab + "", Indent) + TagE + vbCrLf
+        ' The loop reuses TagE for each value, so the map's own end tag is built again here.
+        MapData += RepeatString("" + vbTab + "", Indent) + m_XmlStartChar + "/" + Label + m_XmlEndChar + vbCrLf
         Return MapData
     End Function
 
@@ -935,7 +940,11 @@ Public Class VarMap
             ' Error.Load = 1 into it, and returns False. Error.Load is an ordinary entry, so it
             ' appears in ToString, ToXML and ToFile output.
             MapData = FileToString(FileSpec)
-            Return FromString(MapData, True)
+            Dim ReadError As String = LastError()
+            If FromString(MapData, True) Then Return True
+            ' FromString starts a new error list, so a read failure is recorded again after it.
+            If ReadError.Length > 0 Then m_Error.SetError(ReadError)
+            Return False
         Catch myex As System.IO.IOException
             m_Error.SetError(myex.Message, System.Reflection.MethodBase.GetCurrentMethod().ToString)
         End Try
@@ -955,7 +964,10 @@ Public Class VarMap
             ' Existing entries are kept, and same-named labels are overwritten by the file's
             ' values.
             MapData = FileToString(FileSpec)
-            Return FromString(MapData, False)
+            Dim ReadError As String = LastError()
+            If FromString(MapData, False) Then Return True
+            If ReadError.Length > 0 Then m_Error.SetError(ReadError)
+            Return False
         Catch myex As System.IO.IOException
             m_Error.SetError(myex.Message, System.Reflection.MethodBase.GetCurrentMethod().ToString)
         End Try
@@ -1248,11 +1260,13 @@ Public Class VarMap
         HasEnd = False
         Tag = ""
         Value = ""
-        ' The first start bracket and the first end bracket on the line delimit the tag. A tag
+        ' The first start bracket and the first end bracket after it delimit the tag. A tag
         ' containing a slash anywhere counts as an end tag.
         If InStr(LineData, m_XmlStartChar, CompareMethod.Text) > 0 Then
             FoundPtr = InStr(LineData, m_XmlStartChar, CompareMethod.Text)
-            FoundPtr2 = InStr(LineData, m_XmlEndChar, CompareMethod.Text)
+            FoundPtr2 = InStr(FoundPtr, LineData, m_XmlEndChar, CompareMethod.Text)
+            ' A start bracket with no end bracket after it is no tag, and the line fails to parse.
+            If FoundPtr2 = 0 Then Exit Sub
             TagData = Mid(LineData, FoundPtr + 1, FoundPtr2 - FoundPtr - 1)
             If InStr(TagData, "/", CompareMethod.Text) = 0 Then
                 HasStart = True
@@ -1341,6 +1355,7 @@ Public Class VarMap
             Dim NewLine As String
             Dim VMList As VarMap
             Dim TempStr As String
+            Dim Complete As Boolean = True
 
             m_MemoryStream = New IO.MemoryStream(Src.Length)
             Dim bascii() As Byte = m_Enc.GetBytes(Src)
@@ -1352,9 +1367,9 @@ Public Class VarMap
             NewLine = ""
             m_Error.Clear()
             Do While ReadNextLine(LineData)
-                ' Reading stops at the first line with no start bracket, and the lines converted
-                ' up to that point are still loaded.
-                If Not ParseXmlLine(LineData, NewLine) Then Exit Do
+                ' Reading stops at the first line that does not parse, and the lines converted up
+                ' to that point are still loaded, but FromXML then returns False.
+                If Not ParseXmlLine(LineData, NewLine) Then Complete = False : Exit Do
             Loop
             VMList = New VarMap
             VMList.FromString(NewLine, True)
@@ -1364,7 +1379,9 @@ Public Class VarMap
             ' receives the entries inside root, not a map labelled root.
             TempStr = VMList.GetSubMap("root").ToString
             FromString(TempStr, True)
-            Return True
+            ' FromString starts a new error list, so the failed line is recorded after it.
+            If Not Complete Then m_Error.SetError("Failed to parse XML: " + LineData)
+            Return Complete
         Catch myex As System.IO.IOException
             m_Error.SetError(myex.Message, System.Reflection.MethodBase.GetCurrentMethod().ToString)
             Return False

@@ -91,4 +91,15 @@ Public Class EditDialogTests
                 End Sub)
         Assert.Equal("11~c0HELLO~n01~c1WORLD~n11~c0HELLO", M.EncodedText)
     End Sub
+
+    <Fact>
+    Public Sub ATildeTypedIntoALineIsLeftOut()
+        Dim M As New TextMessage With {.Format = &H80, .EncodedText = "11~c0AB"}
+        Edit(M, Sub(D)
+                    D.TextGetter1.rtbInput.Select(2, 0)
+                    D.TextGetter1.rtbInput.SelectedText = "~C"
+                    D.btnOK.PerformClick()
+                End Sub)
+        Assert.Equal("11~c0ABC", M.EncodedText)
+    End Sub
 End Class

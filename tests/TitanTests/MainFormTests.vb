@@ -147,6 +147,11 @@ Public Class MainFormTests
             Assert.Empty(Boxes.Texts)
         End Using
         Assert.Contains("SHOW: 01~c2~f1SALE~f0~c0 TODAY", m_Sign.Log())
+        ' While a read, write or clear runs, the message is not shown and the guard stays up.
+        SetField(m_Form, "m_Running", True)
+        Handle(m_Form, "cmuDisplayOnSign_Click")
+        Assert.True(GetField(m_Form, "m_Running"))
+        SetField(m_Form, "m_Running", False)
 
         m_Form.lstMsgs.Items(1).Selected = False
         m_Form.lstMsgs.Items(4).Selected = True

@@ -45,6 +45,14 @@ Public Class TracerTests
         Assert.DoesNotContain("09" & vbLf, Text)
         Assert.DoesNotContain("hidden", Text)
         Assert.Contains("forced", Text)
+
+        m_Tracer.MaxTraceLength = 200
+        For I As Integer = 1 To 20
+            m_Tracer.WriteLine("line " & I, True)
+        Next
+        Pump()
+        Assert.InRange(m_Tracer.TraceOutput.TextLength, 1, 200)
+        Assert.Contains("line 20", m_Tracer.TraceOutput.Text)
     End Sub
 
     <Fact>

@@ -11,6 +11,8 @@ Public Class UtilityTests
         Assert.Equal("file.tar", S.GetName("C:\dir\file.tar.gz"))
         Assert.Equal(".gz", S.GetExtension("file.tar.gz"))
         Assert.Equal("file.tar", S.RemoveExtension("file.tar.gz"))
+        Assert.Equal("", S.GetExtension("C:\my.dir\file"))
+        Assert.Equal("C:\my.dir\file", S.RemoveExtension("C:\my.dir\file"))
         Assert.Equal("file.tar.gz", S.GetFullName("C:\dir\file.tar.gz"))
 
         Assert.Equal("Titan", S.Capitalize("titan"))
@@ -24,6 +26,7 @@ Public Class UtilityTests
         Assert.False(S.IsMixedCases("abc"))
 
         Assert.Equal(3, S.CountTotal("abABab", "AB"))
+        Assert.Equal(2, S.CountTotal("xabab", "ab"))
         Assert.Equal("Ttn sgn", S.RemoveVowels("Titan sign"))
         Assert.False(S.HasVowels("xyz"))
         Assert.True(S.IsSpaces("   "))
@@ -36,23 +39,31 @@ Public Class UtilityTests
 
         Assert.Equal("T. L. S.", S.Initials("titan led sign", True, True))
         Assert.Equal("t.l.s.", S.Initials("titan led sign", False, False))
+        Assert.Equal("T.L.", S.Initials("titan  led", True, False))
         Assert.Equal("Titan Led Sign", S.Title("titan led sign"))
+        Assert.Equal("Titan", S.Title("titan"))
+        Assert.Equal("Titan  Led", S.Title("titan  led"))
+        Assert.True(S.IsTitle("Titan  Led"))
         Assert.True(S.IsTitle("Titan Led"))
         Assert.False(S.IsTitle("Titan led"))
         Assert.True(S.IsEmailAddress("sign@titan.com"))
         Assert.False(S.IsEmailAddress("sign.titan.com"))
         Assert.Equal({1, 3}, S.IndexesOf("abab", "b"))
-        Assert.Equal(25, S.PasswordStrength("aB3$"))
+        Assert.Equal(30, S.PasswordStrength("aB3$"))
         Assert.Equal(12, S.PasswordStrength("abcd"))
         Assert.Equal("c"c, S.CharRight("abcd", 1))
         Assert.Equal("d"c, S.CharMid("abcd", 1, 2))
         Assert.Equal("a-b-c", S.InsertSeparator("abc", "-"))
+        Assert.Equal("a--b--c", S.InsertSeparator("abc", "--"))
+        Assert.Equal("", S.InsertSeparator("", "-"))
         Assert.Equal("ab:cd:e", S.InsertSeparatorEvery("abcde", ":", 2))
+        Assert.Equal("ab::cd::e", S.InsertSeparatorEvery("abcde", "::", 2))
         Assert.Equal("ab|cd", S.InsertSeparatorAt("abcd", "|", 2))
         Assert.Equal("bc", S.Substring("abcd", 3, 1))
         Assert.Equal("cd", S.Substring("abcd", 2, 10))
         Assert.Equal("dcba", S.Reverse("abcd"))
         Assert.Equal({"a", "b c", "d"}, S.Split("a ""b c"" d"))
+        Assert.Equal({"a", "b", "c"}, S.Split("a ""b"" c"))
         Assert.Equal({"a", """b", "c""", "d"}, S.Split("a ""b c"" d", True))
     End Sub
 
@@ -67,6 +78,11 @@ Public Class UtilityTests
         Dim Other As New StringCryptor
         Assert.NotEqual(Sealed, Other.Encrypt("Titan sign"))
         Assert.Equal("Titan sign", Other.Decrypt(Other.Encrypt("Titan sign")))
+        ' Without a key of its own, each instance has a different one.
+        Assert.NotEqual(Other.Encrypt("Titan sign"), New StringCryptor().Encrypt("Titan sign"))
+        C.Key = "Schlüssel"
+        C.InitialisationVector = "Vektör"
+        Assert.Equal("Titan sign", C.Decrypt(C.Encrypt("Titan sign")))
     End Sub
 
     <Fact>
@@ -182,6 +198,8 @@ Public Class UtilityTests
         Assert.Equal("C:", P.DriveLetter(True))
         P.FullPath = "/opt/titan/TitanManager.exe"
         Assert.Equal("/opt/titan", P.Path())
+        P.FullPath = "C:\my.dir\file"
+        Assert.Equal("", P.Extension(False))
     End Sub
 
     <Fact>

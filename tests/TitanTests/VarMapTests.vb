@@ -36,6 +36,11 @@ Public Class VarMapTests
         VM.Rename("Enabled", "Active")
         Assert.True(VM.IsTrue("Active"))
         Assert.False(VM.IsLabel("Enabled"))
+        VM.Rename("Active", "Off")
+        Assert.True(VM.IsTrue("Active"))
+        Assert.Equal("N", VM.Get("Off", ""))
+        VM.Rename("Sign.Name", "Title")
+        Assert.Equal("Front", VM.Get("Sign.Title", ""))
         VM.Delete("Off")
         VM.Delete("Sign.Size.Width")
         Assert.False(VM.IsLabel("Off"))
@@ -85,6 +90,7 @@ Public Class VarMapTests
     <Fact>
     Public Sub TextFileAndXmlFormsRoundTrip()
         Dim VM As VarMap = Sample()
+        VM.Set("Sign.Note", "C++ für 1+1")
         Dim Text As String = VM.ToString()
         Assert.StartsWith("{" & vbCrLf & vbTab & """Sign""" & vbCrLf & vbTab & "{" & vbCrLf & vbTab & vbTab & """Name"" = ""Front""", Text)
         Dim Copy As New VarMap
@@ -107,11 +113,20 @@ Public Class VarMapTests
         VM.Label = "Root"
         Dim Xml As String = VM.ToXML()
         Assert.Contains("[Name]Front[/Name]", Xml)
+        Assert.Contains(vbTab & "[/Sign]" & vbCrLf, Xml)
+        Assert.EndsWith("[/Root]" & vbCrLf, Xml)
         Dim FromXml As New VarMap
         Assert.True(FromXml.FromXML(Xml))
         Assert.Equal("192", FromXml.Get("Sign.Size.Width", ""))
         Assert.True(FromXml.IsMap("Empty.Inner"))
         Assert.Equal("Sign,Enabled,Off,Empty", FromXml.GetLabelList("", ",", VarMap.GetMode.SubMapsAndLabels))
+
+        ' A line that does not parse ends the load: what came before it stays, and FromXML says so.
+        Dim Broken As New VarMap
+        Assert.False(Broken.FromXML("[Root]" & vbCrLf & "[A]1[/A]" & vbCrLf & "junk" & vbCrLf & "[/Root]"))
+        Assert.True(Broken.InError())
+        Assert.Equal("1", Broken.Get("A", ""))
+        Assert.False(Broken.FromXML("[Root]" & vbCrLf & "[A"))
     End Sub
 
     <Fact>
