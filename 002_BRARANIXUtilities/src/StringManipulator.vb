@@ -17,9 +17,8 @@ Public Class StringManipulator
     End Function
 
     Public Function GetExtension(Full As String) As String
-        For i As Integer = Full.Length - 1 To 0 Step -1
-            ' A dot before the last folder separator belongs to a folder, not to the file name.
-            If Full.Substring(i, 1) = "\" OrElse Full.Substring(i, 1) = "/" Then Exit For
+        ' Only the file name is searched: a dot in a folder name is no extension.
+        For i As Integer = Full.Length - 1 To GetPath(Full).Length Step -1
             Dim found As Integer = Full.IndexOf(".", i)
             If found > -1 Then Return Full.Substring(found)
         Next

@@ -97,10 +97,10 @@ Public Class Tracer
 
                 Dim FieldCount As Integer = 0
                 Dim Dip As Integer = 8
-                Dim SF As New System.Drawing.StringFormat
-                SF.SetTabStops(0.0F, {0.0F})
-                Dim G As Graphics = CreateGraphics()
                 If m_TraceSpec.Count > 0 Then
+                    Dim SF As New System.Drawing.StringFormat
+                    SF.SetTabStops(0.0F, {0.0F})
+                    Dim G As Graphics = CreateGraphics()
                     Dim DisplayOptions As New SortedList(Of Integer, FieldDetail)
                     For Each TraceOption As FieldDetail In m_TraceSpec
                         ' SortedList.Add throws ArgumentException on a duplicate key. Two fields
@@ -156,8 +156,6 @@ Public Class Tracer
                     If AnyActive Then Active = True
                     Return
                 End If
-                G.Dispose()
-                SF.Dispose()
             Else
                 ' With no options object, the pane takes the full width and a forced message says
                 ' so. An options object with no public fields takes neither branch and leaves the

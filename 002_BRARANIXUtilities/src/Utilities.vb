@@ -841,7 +841,7 @@ Public Class PathSplitter
             If WithDot Then DotOffset = 0
             Dim DotPos As Integer
             ' Only a dot in the file name counts; one in a folder name gives no extension.
-            DotPos = InStr(Mid(m_FullPath, Math.Max(InStrRev(m_FullPath, "\"), InStrRev(m_FullPath, "/")) + 1), ".")
+            DotPos = InStr(Mid(m_FullPath, Path(True).Length + 1), ".")
             If DotPos > 0 Then
                 Return Mid(m_FullPath, InStrRev(m_FullPath, ".", -1, CompareMethod.Text) + DotOffset)
             Else

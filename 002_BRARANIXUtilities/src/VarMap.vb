@@ -896,10 +896,10 @@ Public Class VarMap
                 MapL = CType(MO, MapValueObject)
 
                 TagS = m_XmlStartChar + MapL.Label + m_XmlEndChar
-                TagE = m_XmlStartChar + "/" + MapL.Label + m_XmlEndChar
 
-                ' The value is written as stored, so quotes appear as &#34;.
-                MapData += RepeatString("" + vbTab + "", Indent) + TagS + MapL.Value + TagE + vbCrLf
+                ' The value is written as stored, so quotes appear as &#34;. Its end tag is built
+                ' here, so TagE keeps the map's own end tag for the close below.
+                MapData += RepeatString("" + vbTab + "", Indent) + TagS + MapL.Value + m_XmlStartChar + "/" + MapL.Label + m_XmlEndChar + vbCrLf
             ElseIf TypeOf MO Is VarMap Then
                 MapS = CType(MO, VarMap)
                 MapData += CType(MO, VarMap).ToXML(Indent)
@@ -908,8 +908,7 @@ Public Class VarMap
             End If
         Next
         Indent -= 1
-        ' The loop reuses TagE for each value, so the map's own end tag is built again here.
-        MapData += RepeatString("" + vbTab + "", Indent) + m_XmlStartChar + "/" + Label + m_XmlEndChar + vbCrLf
+        MapData += RepeatString("" + vbTab + "", Indent) + TagE + vbCrLf
         Return MapData
     End Function
 
@@ -940,11 +939,7 @@ Public Class VarMap
             ' Error.Load = 1 into it, and returns False. Error.Load is an ordinary entry, so it
             ' appears in ToString, ToXML and ToFile output.
             MapData = FileToString(FileSpec)
-            Dim ReadError As String = LastError()
-            If FromString(MapData, True) Then Return True
-            ' FromString starts a new error list, so a read failure is recorded again after it.
-            If ReadError.Length > 0 Then m_Error.SetError(ReadError)
-            Return False
+            Return FromString(MapData, True)
         Catch myex As System.IO.IOException
             m_Error.SetError(myex.Message, System.Reflection.MethodBase.GetCurrentMethod().ToString)
         End Try
@@ -964,10 +959,7 @@ Public Class VarMap
             ' Existing entries are kept, and same-named labels are overwritten by the file's
             ' values.
             MapData = FileToString(FileSpec)
-            Dim ReadError As String = LastError()
-            If FromString(MapData, False) Then Return True
-            If ReadError.Length > 0 Then m_Error.SetError(ReadError)
-            Return False
+            Return FromString(MapData, False)
         Catch myex As System.IO.IOException
             m_Error.SetError(myex.Message, System.Reflection.MethodBase.GetCurrentMethod().ToString)
         End Try
@@ -984,8 +976,13 @@ Public Class VarMap
     ''' </remarks>
     ''' -----------------------------------------------------------------------------
     Private Function FromString(ByVal Src As String, ByVal CleanMapFirst As Boolean) As Boolean
+        ' Clear and FromString start a new error list, so an error recorded before (such as a file
+        ' that could not be read) is recorded again when the parse fails.
+        Dim EarlierError As String = LastError()
         If CleanMapFirst Then Clear()
-        Return FromString(Src)
+        If FromString(Src) Then Return True
+        If EarlierError.Length > 0 Then m_Error.SetError(EarlierError)
+        Return False
     End Function
     ''' -----------------------------------------------------------------------------
     ''' <summary>
