@@ -19,5 +19,5 @@ sign=$!
 trap 'kill $sign 2>/dev/null' EXIT
 sleep 1
 echo "Stand-in sign on $port (state $state, what it shows goes to ${TITAN_SIGN_LOG:-/tmp/titan-sign.log})"
-cd "$stubs/../001_TitanManager/src/bin/Debug/net48"
+cd "$stubs/../TitanManager/src/bin/Debug/net48"
 LD_PRELOAD=$stubs/bin/libmodemlines.so LD_LIBRARY_PATH=$stubs/bin${LD_LIBRARY_PATH:+:$LD_LIBRARY_PATH} mono TitanManager.exe "$@"
