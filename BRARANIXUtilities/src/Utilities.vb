@@ -491,13 +491,6 @@ Public Class ByteBuffer
 
     End Sub
 
-    ' Append an Integer constant such as &H2 as one Byte
-    Public Sub Append(ByVal Value As Integer)
-
-        Me.AppendAsByte(Value)
-
-    End Sub
-
     ' Append a Character to the Buffer
     Public Sub Append(ByVal Value As Char)
 

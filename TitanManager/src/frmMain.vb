@@ -264,13 +264,13 @@ Public Class frmMain
 
                 'Build read message request
                 Request.Clear()
-                Request.Append(&H2)
+                Request.Append(ASCII.A_STX)
                 Request.Append("F9")
                 Request.Append(cboAddr.Text)
                 Request.Append("9B0001")
                 ' The slot number goes as two hex digits; for example, slot 12 is sent as "0C".
                 Request.Append(Hex(I).PadLeft(2, "0"))
-                Request.Append(&H3)
+                Request.Append(ASCII.A_ETX)
 
                 'Update progress status
                 tssProgress.Value = I
@@ -389,7 +389,7 @@ Public Class frmMain
                     Dim EncodedText As String = Msg.EncodedText
                     'Build Write Message
                     Request.Clear()
-                    Request.Append(&H2)
+                    Request.Append(ASCII.A_STX)
                     Request.Append("F9")
                     Request.Append(cboAddr.Text)
                     ' Command 9A writes one slot. After the slot ID, its fields follow the order
@@ -403,7 +403,7 @@ Public Class frmMain
                     Request.Append(Hex(PresetTimer).PadLeft(4, "0"))
                     Request.Append(Hex(NextMessageID).PadLeft(2, "0"))
                     Request.Append(EncodedText)
-                    Request.Append(&H3)
+                    Request.Append(ASCII.A_ETX)
                     'Send request to device
                     If m_Tracing.Messaging Then m_Tracer.WriteLine("Store Msg Tx: " & ByteBufferToString(Request), False)
                     If Not m_TitanViaSerial.Transact(Request, Response) Then
@@ -499,7 +499,7 @@ Public Class frmMain
                 Dim EncodedText As String = Msg.EncodedText
                 'Build Write Message
                 Request.Clear()
-                Request.Append(&H2)
+                Request.Append(ASCII.A_STX)
                 Request.Append("F9")
                 Request.Append(cboAddr.Text)
                 Request.Append("9A0001")
@@ -508,7 +508,7 @@ Public Class frmMain
                 Request.Append(Hex(PresetTimer).PadLeft(4, "0"))
                 Request.Append(Hex(NextMessageID).PadLeft(2, "0"))
                 Request.Append(EncodedText)
-                Request.Append(&H3)
+                Request.Append(ASCII.A_ETX)
                 'Send request to device
                 If m_Tracing.Messaging Then m_Tracer.WriteLine("Store Msg Tx: " & ByteBufferToString(Request), False)
                 If Not m_TitanViaSerial.Transact(Request, Response) Then
@@ -1286,7 +1286,7 @@ Public Class frmMain
             Response = New ByteBuffer
 
             'Build display message request
-            Request.Append(&H2)
+            Request.Append(ASCII.A_STX)
             Request.Append("F9")
             Request.Append(cboAddr.Text)
             ' This frame carries format, timer, next ID and text in the same layout as a stored
@@ -1296,7 +1296,7 @@ Public Class frmMain
             Request.Append(Hex(Tmr).PadLeft(4, "0"))
             Request.Append(Hex(NextMsg).PadLeft(2, "0"))
             Request.Append(MsgText)
-            Request.Append(&H3)
+            Request.Append(ASCII.A_ETX)
             If m_Tracing.Messaging Then m_Tracer.WriteLine("Tx: " & ByteBufferToString(Request), False)
             If Not m_TitanViaSerial.Transact(Request, Response) Then
                 MsgBox("Transaction Failed")
@@ -1314,12 +1314,12 @@ Public Class frmMain
         Dim R As Boolean
         Dim Request As New ByteBuffer
 
-        Request.Append(&H2)
+        Request.Append(ASCII.A_STX)
         Request.Append("F9")
         Request.Append(cboAddr.Text)
         Request.Append("9B0001")
         Request.Append(Hex(Slot).PadLeft(2, "0"))
-        Request.Append(&H3)
+        Request.Append(ASCII.A_ETX)
         If m_Tracing.Messaging Then m_Tracer.WriteLine("Tx: " & ByteBufferToString(Request), False)
         If m_TitanViaSerial.Transact(Request, Response) Then
             If m_Tracing.Messaging Then m_Tracer.WriteLine("Rx: " & ByteBufferToString(Response), False)
@@ -1337,11 +1337,11 @@ Public Class frmMain
             Dim Request As New ByteBuffer
 
             'Commit settings to non-volatile memory
-            Request.Append(&H2)
+            Request.Append(ASCII.A_STX)
             Request.Append("F9")
             Request.Append(cboAddr.Text)
             Request.Append("490001")
-            Request.Append(&H3)
+            Request.Append(ASCII.A_ETX)
             If m_Tracing.Messaging Then m_Tracer.WriteLine("Commit NV Tx: " & ByteBufferToString(Request), False)
             If Not m_TitanViaSerial.Transact(Request, Response) Then
                 MsgBox("Failed to save defaults")
@@ -1366,11 +1366,11 @@ Public Class frmMain
             Dim Request As New ByteBuffer
 
             'Reload settings from non-volatile memory
-            Request.Append(&H2)
+            Request.Append(ASCII.A_STX)
             Request.Append("F9")
             Request.Append(cboAddr.Text)
             Request.Append("480001")
-            Request.Append(&H3)
+            Request.Append(ASCII.A_ETX)
             If Not m_TitanViaSerial.Transact(Request, Response) Then
                 MsgBox("Failed to reload settings")
                 Return False
@@ -1397,11 +1397,11 @@ Public Class frmMain
             Dim Request As New ByteBuffer
 
             'Load factory defaults
-            Request.Append(&H2)
+            Request.Append(ASCII.A_STX)
             Request.Append("F9")
             Request.Append(cboAddr.Text)
             Request.Append("4B0001")
-            Request.Append(&H3)
+            Request.Append(ASCII.A_ETX)
             ' Failures are collected in Res instead of being returned at once, so the startup ID
             ' and the commit are still attempted.
             If Not m_TitanViaSerial.Transact(Request, Response) Then Res = False
@@ -1425,13 +1425,13 @@ Public Class frmMain
             Dim Response As New ByteBuffer
             Dim Request As New ByteBuffer
 
-            Request.Append(&H2)
+            Request.Append(ASCII.A_STX)
             Request.Append("F9")
             Request.Append(cboAddr.Text)
             ' The slot number follows as two hex digits, as in the read and write requests.
             Request.Append("650001")
             Request.Append(Hex(MsgID).PadLeft(2, "0"))
-            Request.Append(&H3)
+            Request.Append(ASCII.A_ETX)
             If Not m_TitanViaSerial.Transact(Request, Response) Then
                 MsgBox("Failed to delete message " & CStr(MsgID))
                 m_TitanViaSerial.Close()
@@ -1453,11 +1453,11 @@ Public Class frmMain
             Dim Response As New ByteBuffer
             Dim Request As New ByteBuffer
 
-            Request.Append(&H2)
+            Request.Append(ASCII.A_STX)
             Request.Append("F9")
             Request.Append(cboAddr.Text)
             Request.Append("030001")
-            Request.Append(&H3)
+            Request.Append(ASCII.A_ETX)
             ' -1 is the failure value. Callers skip the DLV check when they get it.
             If Not m_TitanViaSerial.Transact(Request, Response) Then Return -1
             Dim RSP As String = ByteBufferToString(Response)
@@ -1477,11 +1477,11 @@ Public Class frmMain
             Dim Response As New ByteBuffer
             Dim Request As New ByteBuffer
 
-            Request.Append(&H2)
+            Request.Append(ASCII.A_STX)
             Request.Append("F9")
             Request.Append(cboAddr.Text)
             Request.Append("040001")
-            Request.Append(&H3)
+            Request.Append(ASCII.A_ETX)
             If Not m_TitanViaSerial.Transact(Request, Response) Then Return "Error"
             Dim RSP As String = ByteBufferToString(Response)
             If Not Mid(RSP, 9, 2).Equals("00") Then
@@ -1504,11 +1504,11 @@ Public Class frmMain
             Dim Response As New ByteBuffer
             Dim Request As New ByteBuffer
 
-            Request.Append(&H2)
+            Request.Append(ASCII.A_STX)
             Request.Append("F9")
             Request.Append(cboAddr.Text)
             Request.Append("300001")
-            Request.Append(&H3)
+            Request.Append(ASCII.A_ETX)
             If Not m_TitanViaSerial.Transact(Request, Response) Then Return "Error"
             Dim RSP As String = ByteBufferToString(Response)
             If Not Mid(RSP, 9, 2).Equals("00") Then
@@ -1531,11 +1531,11 @@ Public Class frmMain
             Dim Response As New ByteBuffer
             Dim Request As New ByteBuffer
 
-            Request.Append(&H2)
+            Request.Append(ASCII.A_STX)
             Request.Append("F9")
             Request.Append(cboAddr.Text)
             Request.Append("020001")
-            Request.Append(&H3)
+            Request.Append(ASCII.A_ETX)
             ' These are cleared first, so a failed read leaves 0 x 0 for the edit dialog instead
             ' of an earlier sign's size.
             m_DisplayWidth = 0
@@ -1565,11 +1565,11 @@ Public Class frmMain
             Dim Response As New ByteBuffer
             Dim Request As New ByteBuffer
 
-            Request.Append(&H2)
+            Request.Append(ASCII.A_STX)
             Request.Append("F9")
             Request.Append(cboAddr.Text)
             Request.Append("460001")
-            Request.Append(&H3)
+            Request.Append(ASCII.A_ETX)
             ' 255 is the failure value for these one-byte reads, so a stored 255 cannot be told
             ' apart from a failed read.
             If Not m_TitanViaSerial.Transact(Request, Response) Then Return 255
@@ -1590,12 +1590,12 @@ Public Class frmMain
             Dim Response As New ByteBuffer
             Dim Request As New ByteBuffer
 
-            Request.Append(&H2)
+            Request.Append(ASCII.A_STX)
             Request.Append("F9")
             Request.Append(cboAddr.Text)
             Request.Append("470001")
             Request.Append(Hex(Speed).PadLeft(2, "0"))
-            Request.Append(&H3)
+            Request.Append(ASCII.A_ETX)
             If m_Tracing.Messaging Then m_Tracer.WriteLine("Set Speed Tx: " & ByteBufferToString(Request), False)
             If Not m_TitanViaSerial.Transact(Request, Response) Then Return False
             Dim RSP As String = ByteBufferToString(Response)
@@ -1616,11 +1616,11 @@ Public Class frmMain
             Dim Response As New ByteBuffer
             Dim Request As New ByteBuffer
 
-            Request.Append(&H2)
+            Request.Append(ASCII.A_STX)
             Request.Append("F9")
             Request.Append(cboAddr.Text)
             Request.Append("407001")
-            Request.Append(&H3)
+            Request.Append(ASCII.A_ETX)
             If Not m_TitanViaSerial.Transact(Request, Response) Then Return 255
             Dim RSP As String = ByteBufferToString(Response)
             If Not Mid(RSP, 9, 2).Equals("00") Then
@@ -1639,12 +1639,12 @@ Public Class frmMain
             Dim Response As New ByteBuffer
             Dim Request As New ByteBuffer
 
-            Request.Append(&H2)
+            Request.Append(ASCII.A_STX)
             Request.Append("F9")
             Request.Append(cboAddr.Text)
             Request.Append("417001")
             Request.Append(Hex(ID).PadLeft(2, "0"))
-            Request.Append(&H3)
+            Request.Append(ASCII.A_ETX)
             If m_Tracing.Messaging Then m_Tracer.WriteLine("Startup Message Tx: " & ByteBufferToString(Request), False)
             If Not m_TitanViaSerial.Transact(Request, Response) Then Return False
             Dim RSP As String = ByteBufferToString(Response)
@@ -1665,11 +1665,11 @@ Public Class frmMain
             Dim Response As New ByteBuffer
             Dim Request As New ByteBuffer
 
-            Request.Append(&H2)
+            Request.Append(ASCII.A_STX)
             Request.Append("F9")
             Request.Append(cboAddr.Text)
             Request.Append("407101")
-            Request.Append(&H3)
+            Request.Append(ASCII.A_ETX)
             If Not m_TitanViaSerial.Transact(Request, Response) Then Return 255
             Dim RSP As String = ByteBufferToString(Response)
             If Not Mid(RSP, 9, 2).Equals("00") Then
@@ -1688,12 +1688,12 @@ Public Class frmMain
             Dim Response As New ByteBuffer
             Dim Request As New ByteBuffer
 
-            Request.Append(&H2)
+            Request.Append(ASCII.A_STX)
             Request.Append("F9")
             Request.Append(cboAddr.Text)
             Request.Append("417101")
             Request.Append(Hex(State).PadLeft(2, "0"))
-            Request.Append(&H3)
+            Request.Append(ASCII.A_ETX)
             If Not m_TitanViaSerial.Transact(Request, Response) Then Return False
             If Not Mid(ByteBufferToString(Response), 9, 2).Equals("00") Then
                 MsgBox("Failed to read Operating Mode")
@@ -1711,11 +1711,11 @@ Public Class frmMain
             Dim Response As New ByteBuffer
             Dim Request As New ByteBuffer
 
-            Request.Append(&H2)
+            Request.Append(ASCII.A_STX)
             Request.Append("F9")
             Request.Append(cboAddr.Text)
             Request.Append("40FE01")
-            Request.Append(&H3)
+            Request.Append(ASCII.A_ETX)
             If Not m_TitanViaSerial.Transact(Request, Response) Then Return 255
             Dim RSP As String = ByteBufferToString(Response)
             If Not Mid(RSP, 9, 2).Equals("00") Then
@@ -1734,12 +1734,12 @@ Public Class frmMain
             Dim Response As New ByteBuffer
             Dim Request As New ByteBuffer
 
-            Request.Append(&H2)
+            Request.Append(ASCII.A_STX)
             Request.Append("F9")
             Request.Append(cboAddr.Text)
             Request.Append("41FE01")
             Request.Append(Hex(OperatingMode).PadLeft(2, "0"))
-            Request.Append(&H3)
+            Request.Append(ASCII.A_ETX)
             If Not m_TitanViaSerial.Transact(Request, Response) Then Return False
             If Not Mid(ByteBufferToString(Response), 9, 2).Equals("00") Then
                 MsgBox("Failed to Write Operating Mode")
@@ -1757,13 +1757,13 @@ Public Class frmMain
             Dim Response As New ByteBuffer
             Dim Request As New ByteBuffer
 
-            Request.Append(&H2)
+            Request.Append(ASCII.A_STX)
             Request.Append("F9")
             Request.Append(cboAddr.Text)
             Request.Append("E0")
             Request.Append(Hex(TestMode).PadLeft(2, "0"))
             Request.Append("01")
-            Request.Append(&H3)
+            Request.Append(ASCII.A_ETX)
             If Not m_TitanViaSerial.Transact(Request, Response) Then Return False
             If Not Mid(ByteBufferToString(Response), 9, 2).Equals("00") Then
                 MsgBox("Failed to Display Test Mode")
@@ -1781,11 +1781,11 @@ Public Class frmMain
             Dim Response As New ByteBuffer
             Dim Request As New ByteBuffer
 
-            Request.Append(&H2)
+            Request.Append(ASCII.A_STX)
             Request.Append("F9")
             Request.Append(cboAddr.Text)
             Request.Append("600001")
-            Request.Append(&H3)
+            Request.Append(ASCII.A_ETX)
             If Not m_TitanViaSerial.Transact(Request, Response) Then Return False
             If Not Mid(ByteBufferToString(Response), 9, 2).Equals("00") Then
                 MsgBox("Failed to Display Test Mode")
@@ -1807,13 +1807,13 @@ Public Class frmMain
             ' Two end bytes go ahead of the start byte here, unlike every other request.
             ' ByteBufferToString would strip only one byte at each end, so this request does not
             ' trace cleanly through it.
-            Request.Append(&H3)
-            Request.Append(&H3)
-            Request.Append(&H2)
+            Request.Append(ASCII.A_ETX)
+            Request.Append(ASCII.A_ETX)
+            Request.Append(ASCII.A_STX)
             Request.Append("F9")
             Request.Append(cboAddr.Text)
             Request.Append("310003")
-            Request.Append(&H3)
+            Request.Append(ASCII.A_ETX)
             ' Input is flushed before each attempt, so bytes that were already received are not
             ' read as the reply.
             m_TitanViaSerial.FlushRxBuffers()
@@ -1850,11 +1850,11 @@ Public Class frmMain
             Dim Response As New ByteBuffer
             Dim Request As New ByteBuffer
 
-            Request.Append(&H2)
+            Request.Append(ASCII.A_STX)
             Request.Append("F9")
             Request.Append(cboAddr.Text)
             Request.Append("420001")
-            Request.Append(&H3)
+            Request.Append(ASCII.A_ETX)
             If Not m_TitanViaSerial.Transact(Request, Response) Then Return Params
             Dim RSP As String = ByteBufferToString(Response)
             If Not Mid(RSP, 9, 2).Equals("00") Then
@@ -1880,7 +1880,7 @@ Public Class frmMain
             Dim Response As New ByteBuffer
             Dim Request As New ByteBuffer
 
-            Request.Append(&H2)
+            Request.Append(ASCII.A_STX)
             Request.Append("F9")
             Request.Append(cboAddr.Text)
             Request.Append("430001")
@@ -1889,7 +1889,7 @@ Public Class frmMain
             Request.Append(Hex(Params.StartChar).PadLeft(2, "0"))
             Request.Append(Hex(Params.EndChar).PadLeft(2, "0"))
             Request.Append(Hex(Params.ResponseDelay).PadLeft(2, "0"))
-            Request.Append(&H3)
+            Request.Append(ASCII.A_ETX)
             If Not m_TitanViaSerial.Transact(Request, Response) Then Return False
             If Not Mid(ByteBufferToString(Response), 9, 2).Equals("00") Then
                 MsgBox("Failed to write RS485 Parameters")
@@ -1911,11 +1911,11 @@ Public Class frmMain
             Dim Response As New ByteBuffer
             Dim Request As New ByteBuffer
 
-            Request.Append(&H2)
+            Request.Append(ASCII.A_STX)
             Request.Append("F9")
             Request.Append(cboAddr.Text)
             Request.Append("440001")
-            Request.Append(&H3)
+            Request.Append(ASCII.A_ETX)
             If Not m_TitanViaSerial.Transact(Request, Response) Then Return Params
             Dim RSP As String = ByteBufferToString(Response)
             If Not Mid(RSP, 9, 2).Equals("00") Then
@@ -1939,7 +1939,7 @@ Public Class frmMain
             Dim Response As New ByteBuffer
             Dim Request As New ByteBuffer
 
-            Request.Append(&H2)
+            Request.Append(ASCII.A_STX)
             Request.Append("F9")
             Request.Append(cboAddr.Text)
             Request.Append("450001")
@@ -1948,7 +1948,7 @@ Public Class frmMain
             Request.Append(Hex(Params.StartChar).PadLeft(2, "0"))
             Request.Append(Hex(Params.EndChar).PadLeft(2, "0"))
             Request.Append(Hex(Params.ResponseDelay).PadLeft(2, "0"))
-            Request.Append(&H3)
+            Request.Append(ASCII.A_ETX)
             If Not m_TitanViaSerial.Transact(Request, Response) Then Return False
             If Not Mid(ByteBufferToString(Response), 9, 2).Equals("00") Then
                 MsgBox("Failed to write RS232 Parameters")

@@ -5,9 +5,9 @@ Public Class TransactorTests
 
     Private Shared Function Frame(ByVal Text As String) As ByteBuffer
         Dim B As New ByteBuffer
-        B.Append(&H2)
+        B.Append(ASCII.A_STX)
         B.Append(Text)
-        B.Append(&H3)
+        B.Append(ASCII.A_ETX)
         Return B
     End Function
 

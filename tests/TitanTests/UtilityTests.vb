@@ -136,7 +136,7 @@ Public Class UtilityTests
     <Fact>
     Public Sub ByteBufferAppendsInsertsAndReadsWithEndianChoice()
         Dim Buf As New ByteBuffer(2, 2)
-        Buf.Append(&H2)
+        Buf.Append(ASCII.A_STX)
         Buf.Append("AB")
         Buf.AppendWord(&H1234, ByteBuffer.EndianStyle.BigEndian)
         Buf.AppendLong(&H12345678, ByteBuffer.EndianStyle.LittleEndian)
