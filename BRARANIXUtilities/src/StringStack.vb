@@ -6,7 +6,7 @@ Public Class StringStack
     Private m_Index As Integer = -1
 
     Public Sub Push(Element As String)
-        If m_Index >= 1023 Then
+        If m_Index >= MaxSize - 1 Then
             Throw New InvalidOperationException("Stack is full")
         End If
         m_Index += 1

@@ -34,7 +34,7 @@ Public Class TraceOptions
     Private Const INCL_CLR_ALL As Boolean = True
     Private Const OMIT_CLR_ALL As Boolean = False
 
-    <BRARANIX.Utilities.Tracer.FieldDescriptionAttribute(1, "Titan Messaging", True, True)> _
+    <BRARANIX.Utilities.Tracer.FieldDescriptionAttribute(1, "Titan Messaging", INCL_SET_ALL, INCL_CLR_ALL)> _
     Public Messaging As Boolean = False
 
 End Class
