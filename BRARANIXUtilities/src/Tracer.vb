@@ -95,8 +95,8 @@ Public Class Tracer
                 Dim AnyActive As Boolean = False
                 gbxOptions.Visible = True
 
-                Dim FieldCount As Integer = 0
-                Dim Dip As Integer = 8
+                Dim WidestCheckbox As Integer = 0
+                Dim NextTop As Integer = 8
                 If m_TraceSpec.Count > 0 Then
                     Dim SF As New System.Drawing.StringFormat
                     SF.SetTabStops(0.0F, {0.0F})
@@ -115,15 +115,15 @@ Public Class Tracer
                         Dim F As FieldDetail = kvp.Value
                         Dim CB As New System.Windows.Forms.CheckBox
                         ' Width is the measured caption plus 25 pixels for the check glyph and
-                        ' padding. FieldCount ends up holding the widest checkbox.
+                        ' padding.
                         CB.Width = CInt(G.MeasureString(F.Description, CB.Font, 10000, SF).Width) + 25
-                        If CB.Width > FieldCount Then FieldCount = CB.Width
+                        If CB.Width > WidestCheckbox Then WidestCheckbox = CB.Width
                         CB.Parent = pnlOptions
                         CB.Left = 8
                         ' Checkboxes stack 20 pixels apart starting at y = 8, so the fourth sits
                         ' at 8 + 3 × 20 = 68.
-                        CB.Top = Dip
-                        Dip = Dip + 20
+                        CB.Top = NextTop
+                        NextTop = NextTop + 20
                         CB.Text = F.Description
                         CB.Tag = F        ' The tag property allows us to save the associated TraceSpec, ie: the FieldDetail structure.
                         ' The field must be Boolean or convertible by CBool, or
@@ -142,7 +142,7 @@ Public Class Tracer
                     gbxOptions.Top = MainMenu.Height + 4
                     ' Example: a widest checkbox of 150 gives a group box 175 wide. With a form
                     ' width of 800, the trace pane is then 800 − 175 − 32 = 593 wide.
-                    gbxOptions.Width = FieldCount + 25 ' width of the checkbox field plus 8 pixels left and let's put an equal border on the right hand side.
+                    gbxOptions.Width = WidestCheckbox + 25 ' width of the checkbox field plus 8 pixels left and let's put an equal border on the right hand side.
                     gbxOptions.Height = (StatusBar.Top - gbxOptions.Top) - 8
 
                     TraceOutput.Top = MainMenu.Height + 8
