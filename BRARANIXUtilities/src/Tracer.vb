@@ -267,7 +267,7 @@ Public Class Tracer
 
             Dim i As Integer
             Dim TraceString As New System.Text.StringBuilder
-            Dim iMax As Integer = CInt(UBound(Array))
+            Dim iMax As Integer = UBound(Array)
 
             For i = 0 To iMax
                 ' Right("00" & Hex(...), 2) always yields two digits: 10 becomes "0A" and 255

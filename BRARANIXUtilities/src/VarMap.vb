@@ -845,18 +845,18 @@ Public Class VarMap
         Dim MapL As MapValueObject
         Dim MapS As VarMap
 
-        MapData = RepeatString("" + vbTab + "", Indent) + "{" + vbCrLf
+        MapData = RepeatString(vbTab, Indent) + "{" + vbCrLf
         Indent += 1
 
         For Each MO In Me.m_MapData
 
             If TypeOf MO Is MapValueObject Then
                 MapL = CType(MO, MapValueObject)
-                MapData += RepeatString("" + vbTab + "", Indent) + """" + MapL.Label _
+                MapData += RepeatString(vbTab, Indent) + """" + MapL.Label _
                            + """ = """ + MapL.Value + """" + vbCrLf
             ElseIf TypeOf MO Is VarMap Then
                 MapS = CType(MO, VarMap)
-                MapData += RepeatString("" + vbTab + "", Indent) + """" + MapS.Label + """" + vbCrLf
+                MapData += RepeatString(vbTab, Indent) + """" + MapS.Label + """" + vbCrLf
                 MapData += CType(MO, VarMap).ToString(Indent)
             Else
                 ' Through this class only VarMap and MapValueObject are added; another type can
@@ -865,7 +865,7 @@ Public Class VarMap
             End If
         Next
         Indent -= 1
-        MapData += RepeatString("" + vbTab + "", Indent) + "}" + vbCrLf
+        MapData += RepeatString(vbTab, Indent) + "}" + vbCrLf
         Return MapData
     End Function
 
@@ -887,7 +887,7 @@ Public Class VarMap
         TagS = m_XmlStartChar + Label + m_XmlEndChar
         TagE = m_XmlStartChar + "/" + Label + m_XmlEndChar
 
-        MapData = RepeatString("" + vbTab + "", Indent) + TagS + vbCrLf
+        MapData = RepeatString(vbTab, Indent) + TagS + vbCrLf
         Indent += 1
 
         For Each MO In m_MapData
@@ -899,7 +899,7 @@ Public Class VarMap
 
                 ' The value is written as stored, so quotes appear as &#34;. Its end tag is built
                 ' here, so TagE keeps the map's own end tag for the close below.
-                MapData += RepeatString("" + vbTab + "", Indent) + TagS + MapL.Value + m_XmlStartChar + "/" + MapL.Label + m_XmlEndChar + vbCrLf
+                MapData += RepeatString(vbTab, Indent) + TagS + MapL.Value + m_XmlStartChar + "/" + MapL.Label + m_XmlEndChar + vbCrLf
             ElseIf TypeOf MO Is VarMap Then
                 MapS = CType(MO, VarMap)
                 MapData += CType(MO, VarMap).ToXML(Indent)
@@ -908,7 +908,7 @@ Public Class VarMap
             End If
         Next
         Indent -= 1
-        MapData += RepeatString("" + vbTab + "", Indent) + TagE + vbCrLf
+        MapData += RepeatString(vbTab, Indent) + TagE + vbCrLf
         Return MapData
     End Function
 

@@ -27,7 +27,7 @@ Public Class ctlTextGetter
         Dim fontData() As Byte = _
             New Byte(CInt(myStream.Length)) {}
 
-        myStream.Read(fontData, 0, Int(CInt(myStream.Length)))
+        myStream.Read(fontData, 0, CInt(myStream.Length))
 
         Dim fontPtr As IntPtr = _
             System.Runtime.InteropServices. _

@@ -714,8 +714,8 @@ Public Class frmMain
             T = CStr(M.MessageID)
             VM.Set(T & ".Format", Hex(M.Format).PadLeft(2, "0"))
             VM.Set(T & ".Timer", CStr(M.MessageTimer))
-            VM.Set(T & ".NextMsg", CStr(CInt(M.NextMessageID)))
-            VM.Set(T & ".EncodedText", CStr(M.EncodedText))
+            VM.Set(T & ".NextMsg", CStr(M.NextMessageID))
+            VM.Set(T & ".EncodedText", M.EncodedText)
         Next
         VM.ToFile(SFD.FileName)
     End Sub
@@ -759,7 +759,7 @@ Public Class frmMain
             M.NextMessageID = CByte(VM.Get(MsgData(I) & ".NextMsg", "0"))
             M.EncodedText = VM.Get(MsgData(I) & ".EncodedText", "")
             'Build list item
-            listItem = New ListViewItem(CStr(MsgData(I)))
+            listItem = New ListViewItem(MsgData(I))
             listItem.SubItems.Add("")
             listItem.SubItems.Add("")
             listItem.SubItems.Add("")
@@ -1118,11 +1118,11 @@ Public Class frmMain
             End If
 
             'Write RS485 data
-            Params.BaudID = CInt(cboBaud_485.SelectedIndex)
+            Params.BaudID = cboBaud_485.SelectedIndex
             ' An unselected baud combo gives -1, which does not fit the Byte field set above. The
             ' write then ends in the Catch, before the commit. Address index N is sent as address
             ' N+1.
-            Params.DeviceAddr = CInt(cboAddr_485.SelectedIndex) + 1
+            Params.DeviceAddr = cboAddr_485.SelectedIndex + 1
             ' The start and end boxes are parsed as decimal by CByte and sent as two hex digits.
             ' So "02" goes as 02, but "10" would go as 0A.
             Params.StartChar = CByte(cboStart_485.Text)
@@ -1133,8 +1133,8 @@ Public Class frmMain
             End If
 
             'Write RS232 data
-            Params.BaudID = CInt(cboBaud_232.SelectedIndex)
-            Params.DeviceAddr = CInt(cboAddr_232.SelectedIndex) + 1
+            Params.BaudID = cboBaud_232.SelectedIndex
+            Params.DeviceAddr = cboAddr_232.SelectedIndex + 1
             Params.StartChar = CByte(cboStart_232.Text)
             Params.EndChar = CByte(cboEnd_232.Text)
             Params.ResponseDelay = CByte(tbxRspDel_232.Text)
